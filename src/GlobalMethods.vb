@@ -1,4 +1,3 @@
-Imports System.Data.SqlClient
 ''' <summary>
 ''' Shared members of the validators: the sections and event types that name a ConversionLog entry,
 ''' the yes-word reading of legacy flags, and the lookups that turn names into ids on the caller's
@@ -30,24 +29,24 @@ Public Module GlobalMethods
         End Select
     End Function
 
-    Public Function GetInstID(ByVal con As SqlConnection, ByVal name As String) As Integer
+    Public Function GetInstID(ByVal con As SqlClient.SqlConnection, ByVal name As String) As Integer
         Return GetID(con, "SELECT ID FROM Instruments WHERE Name = @value", name)
     End Function
 
-    Public Function GetUserID(ByVal con As SqlConnection, ByVal name As String) As Integer
+    Public Function GetUserID(ByVal con As SqlClient.SqlConnection, ByVal name As String) As Integer
         Return GetID(con, "SELECT ID FROM Users WHERE Name = @value", name)
     End Function
 
-    Public Function GetStateID(ByVal con As SqlConnection, ByVal name As String) As Integer
+    Public Function GetStateID(ByVal con As SqlClient.SqlConnection, ByVal name As String) As Integer
         Return GetID(con, "SELECT ID FROM States WHERE Name = @value", name)
     End Function
 
-    Public Function GetStateAbbrev(ByVal con As SqlConnection, ByVal abbreviation As String) As Integer
+    Public Function GetStateAbbrev(ByVal con As SqlClient.SqlConnection, ByVal abbreviation As String) As Integer
         Return GetID(con, "SELECT ID FROM States WHERE Abbreviation = @value", abbreviation)
     End Function
 
-    Private Function GetID(ByVal con As SqlConnection, ByVal sql As String, ByVal value As String) As Integer
-        Using cmd As New SqlCommand(sql, con)
+    Private Function GetID(ByVal con As SqlClient.SqlConnection, ByVal sql As String, ByVal value As String) As Integer
+        Using cmd As New SqlClient.SqlCommand(sql, con)
             cmd.Parameters.AddWithValue("@value", value)
             Dim id As Object = cmd.ExecuteScalar()
             If id Is Nothing OrElse IsDBNull(id) Then
