@@ -115,13 +115,13 @@ Public Class DocumentsValidator
         iDeptID = DepartmentID
     End Sub
     ''' <summary>
-    ''' A parsed date wins. Without one, the raw text is kept only if IsDate accepts it, and
+    ''' A parsed date wins. Without one, the text is converted only if IsDate accepts it, and
     ''' anything else is logged as an invalid entry.
     ''' </summary>
     Public Sub setDocumentDate(ByVal DocumentDate As Nullable(Of Date), ByVal value As String, ByVal d As String, ByVal l As List(Of ConversionLog))
         If IsNothing(DocumentDate) = True Then
             If IsDate(value) = True AndAlso String.IsNullOrEmpty(value) = False Then
-                sDocDate = value
+                dtDocDate = CDate(value)
             Else
                 ' The log takes the caller's document number d rather than sDocNumber, so it is
                 ' correct even if setDocNumber has not run yet. Replacing "_" turns
@@ -330,6 +330,7 @@ Public Class DocumentsValidator
         End If
     End Sub
     Public Sub setVolume(ByVal Vol As String, ByVal d As String, ByVal l As List(Of ConversionLog))
+        sVolCert = Vol
     End Sub
     ''' <summary>
     ''' Returns Nothing when no document number was set, and callers must handle that. Book, page

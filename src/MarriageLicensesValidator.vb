@@ -132,27 +132,36 @@ Public Class MarriageLicensesValidator
         If CeremonyType.Length > 50 Then
             Throw New ArgumentOutOfRangeException("CeremonyType", "CeremonyType must be 50 characters or fewer")
         End If
+        sCeremonyType = CeremonyType
     End Sub
 
     Public Sub setAreApplicantsRelated(ByVal Rel As String)
+        If Not String.IsNullOrEmpty(Rel) Then
+            iAreApplicantsRelated = CInt(GetBool(Rel))
+        End If
     End Sub
 
     Public Sub setMaritalStatus(ByVal Status As String)
         If Status.Length > 50 Then
             Throw New ArgumentOutOfRangeException("MaritalStatus", "MarritalStatus must be 50 characters or fewer")
         End If
+        sMaritalStatus = Status
     End Sub
 
     Public Sub setHowRelated(ByVal HowRel As String)
+        sHowRelated = HowRel
     End Sub
 
     Public Sub setCeremonyCity(ByVal City As String)
+        sCeremonyCity = City
     End Sub
 
     Public Sub setCeremonyCounty(ByVal County As String)
+        sCeremonyCounty = County
     End Sub
 
     Public Sub setRecordedDocID(ByVal RecID As Integer)
+        iRecordedDocID = RecID
     End Sub
 
     ''' <summary>
@@ -244,7 +253,7 @@ Public Class MarriageLicensesValidator
 
     Public Sub setRecordedBy(ByVal RecordedBy As String, ByVal con As SqlConnection)
         If Not String.IsNullOrEmpty(RecordedBy) Then
-            Dim userID As Integer = GetUserID(con, RecordedBy)
+            iRecordedBy = GetUserID(con, RecordedBy)
         End If
     End Sub
 
@@ -321,7 +330,7 @@ Public Class MarriageLicensesValidator
         toReturn.IssuedBy = iIssuedBy
         toReturn.IssuedByTitle = sIssuedByTitle
         toReturn.IssuedByCounty = sIssuedByCounty
-        toReturn.CeremonyType = sMarrigeType
+        toReturn.CeremonyType = sCeremonyType
         toReturn.AreApplicantsRelated = iAreApplicantsRelated
         toReturn.MaritalStatus = sMaritalStatus
         toReturn.HowRelated = sHowRelated

@@ -10,7 +10,7 @@ Public Class DocumentsTests
         Dim v As New DocumentsValidator
         v.setDocNumber("2001-0042")
         v.setDepartmentID(3)
-        v.setDocumentDate(#3/15/1999#, "", "2001-0042", logs)
+        v.setDocumentDate(Nothing, "03/15/1999", "2001-0042", logs)
         v.setRecordDateTime(#3/16/1999 10:30:00 AM#, "", "2001-0042", logs)
         v.setReturnTo("Jane Doe")
         v.setReturnZip("12345-6789")
