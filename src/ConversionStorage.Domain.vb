@@ -78,6 +78,7 @@ Namespace Global.ConversionStorage.Domain
         Public Property Custom3 As String
         Public Property LegalCompare As Long
         Public Property LegalSort As Integer
+        Public Property Legal As String
         Public Property Lot As String
         Public Property Notes As String
         Public Property Page As Integer
@@ -139,6 +140,7 @@ Namespace Global.ConversionStorage.Domain
         Public Property ReturnedByTitle As String
         Public Property ResidenceStreet As String
         Public Property ResidenceCity As String
+        Public Property ResidenceState As Integer
         Public Property ResidenceZip As String
         Public Property HadCounciling As Integer
         Public Property IssueDate As Date?
@@ -146,6 +148,13 @@ Namespace Global.ConversionStorage.Domain
         Public Property RecordedDate As Date?
         Public Property RecordedBy As Integer
         Public Property RecordeByTitle As String
+        Public Property MailToStreet As String
+        Public Property MailToCity As String
+        Public Property MailToState As Integer
+        Public Property MailToZip As String
+        Public Property CeremonyPerformedBy As String
+        Public Property FiveDayWaiver As Integer
+        Public Property MarriageType As String
     End Class
 
     Public Class MarriageParty
@@ -158,9 +167,10 @@ Namespace Global.ConversionStorage.Domain
         Public Property SSN As String
         Public Property Street As String
         Public Property City As String
-        Public Property State As Integer
+        Public Property State As String
         Public Property Zip As String
         Public Property POB As Integer
+        Public Property POBText As String
         Public Property DOB As Date
         Public Property MarrigeCount As Integer
         Public Property DateEnded As Date
@@ -193,10 +203,11 @@ Namespace Global.ConversionStorage.Domain
         Public Property FullName As String
         Public Property MaidenName As String
         Public Property POB As Integer
+        Public Property POBText As String
         Public Property Location As String
         Public Property Address As String
         Public Property City As String
-        Public Property State As Integer
+        Public Property State As String
         Public Property Zip As String
     End Class
 

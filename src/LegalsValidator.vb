@@ -168,6 +168,6 @@ Public Class LegalsValidator
             End If
         End If
 
-        Return New Legal With {.DocID = iDocID, .AbstractNumber = iAbstractNumber, .Block = sBlock, .CityID = iCityID, .Custom1 = sCustom1, .Custom2 = sCustom2, .Custom3 = sCustom3, .LegalCompare = lLegalCompare, .LegalSort = iLegalSort, .Lot = sLot, .Notes = sNotes, .Page = iPage, .Rge = sRge, .Sec = sSec, .SubdivisionID = iSubdivisionID, .SurveyName = sSurveyName, .Twp = sTwp}
+        Return New Legal With {.DocID = iDocID, .AbstractNumber = iAbstractNumber, .Block = sBlock, .CityID = iCityID, .Custom1 = sCustom1, .Custom2 = sCustom2, .Custom3 = sCustom3, .LegalCompare = lLegalCompare, .LegalSort = iLegalSort, .Legal = sLegal, .Lot = sLot, .Notes = sNotes, .Page = iPage, .Rge = sRge, .Sec = sSec, .SubdivisionID = iSubdivisionID, .SurveyName = sSurveyName, .Twp = sTwp}
     End Function
 End Class

@@ -215,7 +215,7 @@ Public Class MarriageLicensesValidator
 
     Public Sub setResidenceState(ByVal ST As String, ByVal con As SqlConnection)
         If Not String.IsNullOrEmpty(ST) Then
-            Dim state As Integer = GetStateID(con, ST)
+            iResidenceState = GetStateID(con, ST)
         End If
     End Sub
 
@@ -292,6 +292,7 @@ Public Class MarriageLicensesValidator
         If Zip.Length > 20 Then
             Throw New ArgumentOutOfRangeException("MailToZip", "MailToZip must be 20 characters or fewer")
         End If
+        sMailToZip = Zip
     End Sub
 
     ''' <summary>
@@ -306,9 +307,13 @@ Public Class MarriageLicensesValidator
     End Sub
 
     Public Sub setMarriageType(ByVal Type As String)
+        sMarrigeType = Type
     End Sub
 
     Public Sub setFiveDayWaiver(ByVal Value As String)
+        If Not String.IsNullOrEmpty(Value) Then
+            iFiveDayWaiver = CInt(GetBool(Value))
+        End If
     End Sub
 
     Public Function Validate() As ConversionStorage.Domain.MarriageLicense
@@ -343,6 +348,7 @@ Public Class MarriageLicensesValidator
         toReturn.ReturnedByTitle = sReturnedByTitle
         toReturn.ResidenceStreet = sResidenceStreet
         toReturn.ResidenceCity = sResidenceCity
+        toReturn.ResidenceState = iResidenceState
         toReturn.ResidenceZip = sResidenceZip
         toReturn.HadCounciling = iHadCounceling
         toReturn.IssueDate = dtIssueDate
@@ -350,6 +356,13 @@ Public Class MarriageLicensesValidator
         toReturn.RecordedDate = dtRecordedDate
         toReturn.RecordedBy = iRecordedBy
         toReturn.RecordeByTitle = sRecordedByTitle
+        toReturn.MailToStreet = sMailToStreet
+        toReturn.MailToCity = sMailToCity
+        toReturn.MailToState = iMailToState
+        toReturn.MailToZip = sMailToZip
+        toReturn.CeremonyPerformedBy = sCeremonyPerformedBy
+        toReturn.FiveDayWaiver = iFiveDayWaiver
+        toReturn.MarriageType = sMarrigeType
 
         Return toReturn
     End Function

@@ -15,7 +15,7 @@ Public Class MarriagePartiesValidator
     Private SSN As String = ""
     Private Street As String = ""
     Private City As String = ""
-    Private State As Integer = 0
+    Private State As String = ""
     Private Zip As String = ""
     Private POB As Integer = 0
     Private POBText As String = String.Empty
@@ -455,6 +455,7 @@ Public Class MarriagePartiesValidator
         toReturn.State = State
         toReturn.Zip = Zip
         toReturn.POB = POB
+        toReturn.POBText = POBText
         ' DOB and DateEnded are plain Dates, so if their setters never ran they reach storage as
         ' Date.MinValue rather than Nothing.
         toReturn.DOB = DOB

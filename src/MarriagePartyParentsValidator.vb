@@ -18,7 +18,7 @@ Public Class MarriagePartyParentsValidator
     Private Location As String = ""
     Private Address As String = ""
     Private City As String = ""
-    Private State As Integer = 0
+    Private State As String = ""
     Private Zip As String = ""
 
     Public Sub New()
@@ -197,6 +197,7 @@ Public Class MarriagePartyParentsValidator
         toReturn.FullName = FullName
         toReturn.MaidenName = MaidenName
         toReturn.POB = POB
+        toReturn.POBText = POBText
         toReturn.Location = Location
         toReturn.Address = Address
         toReturn.City = City

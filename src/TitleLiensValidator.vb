@@ -100,7 +100,7 @@ Public Class TitleLiensValidator
                                                                  .Line2 = line2, _
                                                                  .Line3 = line3, _
                                                                  .Line4 = line4, _
-                                                                 .Released = If(IsNothing(lReleaseDateTime), 0, 1), _
+                                                                 .Released = If(lReleased OrElse Not IsNothing(lReleaseDateTime), 1, 0), _
                                                                  .ReleaseDateTime = lReleaseDateTime, _
                                                                  .Notes = lNotes, _
                                                                  .DocID = lDocID, _
@@ -108,7 +108,7 @@ Public Class TitleLiensValidator
                                                                  .Pages = lPages, _
                                                                  .LienHolder = lienHolder, _
                                                                  .NumberOfTitles = lNumberOfTitles, _
-                                                                 .TitleID = New Integer?(titleId)}
+                                                                 .TitleID = titleId}
 
         ' A lien with a Nothing or empty number yields Nothing, and the object built above is
         ' dropped.

@@ -85,12 +85,14 @@ Public Class DocumentsTests
         v.setLot("3-5")
         v.setNotes("Corner lot")
         v.setTwp("T12N")
+        v.setLegal("LOT 3-5 BLK 1,2 OAK HILLS")
         Dim legal As Legal = v.Validate()
         Assert.Equal(9, legal.DocID)
         Assert.Equal("05", legal.Sec)
         Assert.Equal("1,2", legal.Block)
         Assert.Equal("Corner lot" & Environment.NewLine & "Block 1,2" & Environment.NewLine & "Lot 3-5", legal.Notes)
         Assert.Equal("T12N", legal.Twp)
+        Assert.Equal("LOT 3-5 BLK 1,2 OAK HILLS", legal.Legal)
     End Sub
 
     <Fact>

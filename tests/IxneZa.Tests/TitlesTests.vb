@@ -76,7 +76,7 @@ Public Class TitlesTests
     End Sub
 
     <Fact>
-    Public Sub TitleLien_NoNumberGivesNothingAndAnOldReleaseDateIsNoRelease()
+    Public Sub TitleLien_NoNumberGivesNothingAndReleaseNeedsTheFlagOrALaterDate()
         Dim v As New TitleLiensValidator
         v.setLienTitleID(31)
         v.setLienReleaseDate(#1/1/1900#)
@@ -85,6 +85,12 @@ Public Class TitlesTests
         Dim lien As TitleLien = v.Validate()
         Assert.Equal(0, lien.Released)
         Assert.Null(lien.ReleaseDateTime)
+        Dim noTitle As New TitleLiensValidator
+        noTitle.setLienNumber("3")
+        noTitle.setLienReleased(True)
+        Dim released As TitleLien = noTitle.Validate()
+        Assert.Null(released.TitleID)
+        Assert.Equal(1, released.Released)
     End Sub
 
 End Class
