@@ -283,8 +283,7 @@ Public Class MarriageLicensesValidator
     ''' </summary>
     Public Sub setMailToState(ByVal ST As String, ByVal con As SqlConnection)
         If Not String.IsNullOrEmpty(ST) Then
-            Dim state As Integer = GetStateID(con, ST)
-            iMailToState = state
+            iMailToState = GetStateID(con, ST)
         End If
     End Sub
 

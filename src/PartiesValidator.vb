@@ -32,10 +32,7 @@ Public Class PartiesValidator
         ' A name over 70 characters is cut to its first 70. An 85-character name keeps 70
         ' characters and drops 15.
         If sPartyName.Length > 70 Then
-            Dim tmpName As String = sPartyName
-            Dim str As String = tmpName.Substring(0, 70)
-            Dim reason As String = "Truncating party name"
-            sPartyName = str
+            sPartyName = sPartyName.Substring(0, 70)
         End If
         Dim toReturn As New ConversionStorage.Domain.Party
         toReturn.DocumentID = iDocNumber

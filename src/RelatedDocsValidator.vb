@@ -75,12 +75,11 @@ Public Class RelatedDocsValidator
     Public Function Validate() As ConversionStorage.Domain.RelatedDocument
 
         If iDocID > 0 Then
-            Dim rdOut As New ConversionStorage.Domain.RelatedDocument With {.DocID = iDocID, _
-                                                                           .RelatedDocID = iRelatedDocID, _
-                                                                           .RelatedDocNumber = sRelatedDocNumber, _
-                                                                           .RelatedBook = sRelatedBook, _
-                                                                           .RelatedPage = sRelatedPage}
-            Return rdOut
+            Return New ConversionStorage.Domain.RelatedDocument With {.DocID = iDocID, _
+                                                                     .RelatedDocID = iRelatedDocID, _
+                                                                     .RelatedDocNumber = sRelatedDocNumber, _
+                                                                     .RelatedBook = sRelatedBook, _
+                                                                     .RelatedPage = sRelatedPage}
 
         Else
 

@@ -552,7 +552,6 @@ Public Class TitlesValidator
         End If
         ' The Integer flag is read as a Boolean: 0 is False and 1 is True.
         If icv Then
-            Dim titleEndDate As Date? = Nothing
             Dim done As New Title
             done.Number = titleNum
             ' This is empty unless setTypeCode was called.
@@ -576,9 +575,9 @@ Public Class TitlesValidator
             done.State = sState
             done.Country = country
             done.PriorTitleNumber = priorTitle
-            ' This yields Val's result, with 0 when no leading number is present. CInt rounds
+            ' This yields Val's result, which is 0 when no leading number is present. CInt rounds
             ' halves to even, so "2.5" gives 2 and "3.5" gives 4.
-            done.OdometerRead = CInt(If(Val(odometerRead & "") <> 0, Val(odometerRead & ""), 0))
+            done.OdometerRead = CInt(Val(odometerRead & ""))
             done.OdometerFlag = odometerFlag
             done.DamageDisclose = False
             done.SalesTaxNumber = salesTax
@@ -591,7 +590,7 @@ Public Class TitlesValidator
             done.Notes2 = notes2
             done.Notes3 = notes3
             done.Released = False
-            done.ReleasedDateTime = titleEndDate
+            done.ReleasedDateTime = Nothing
             ' Like Year, non-numeric text gives 0 and an out-of-range number throws
             ' OverflowException.
             done.Weight = CInt(Val(weight & ""))
