@@ -3,13 +3,13 @@
 ''' Validate reads the name's Length.
 ''' </summary>
 Public Class PartiesValidator
-    Dim iDocNumber As Integer
+    Dim iDocID As Integer
     Dim sPartyName As String
     Dim tPartyType As Type
     Dim iSortOrder As Integer
 
     Public Sub setDocNumber(ByVal DocID As Integer)
-        iDocNumber = DocID
+        iDocID = DocID
     End Sub
 
     Public Sub setPartyName(ByVal PartyName As String)
@@ -35,7 +35,7 @@ Public Class PartiesValidator
             sPartyName = sPartyName.Substring(0, 70)
         End If
         Dim toReturn As New ConversionStorage.Domain.Party
-        toReturn.DocumentID = iDocNumber
+        toReturn.DocumentID = iDocID
         toReturn.PartyName = sPartyName
         ' Converts the zero-based enum to 1-based values: Grantor (0) becomes 1 and Grantee (1)
         ' becomes 2. An unset type defaults to Grantor and stores 1.

@@ -542,16 +542,16 @@ Public Class TitlesValidator
     End Sub
     Public Function Validate() As Title
 
-        Dim icv As Integer
+        Dim isComplete As Integer
         ' Make, year and VIN must all be non-empty, or Validate returns Nothing and the caller
         ' gets no title for the record.
         If String.IsNullOrEmpty(make) OrElse String.IsNullOrEmpty(sYear) OrElse String.IsNullOrEmpty(sVin) Then
-            icv = 0
+            isComplete = 0
         Else
-            icv = 1
+            isComplete = 1
         End If
         ' The Integer flag is read as a Boolean: 0 is False and 1 is True.
-        If icv Then
+        If isComplete Then
             Dim done As New Title
             done.Number = titleNum
             ' This is empty unless setTypeCode was called.
